@@ -314,6 +314,7 @@ Public Class mFrmMT1251
 
         ' Must follow the Command read, because parsing the definition also parses mstrCommand.
         Call subXml_画面定義_Read()
+        If Me.IsDisposed Then Exit Sub      '画面定義エラーで閉じた
 
         'システムマスター
         With gobjSystm
@@ -348,6 +349,7 @@ Public Class mFrmMT1251
     ''' </summary>
     Private Sub FrmMT1251_Shown(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Shown
         Dim intI As Integer
+        If Me.IsDisposed Then Exit Sub      'ロード中に閉じた（Mono はその後も Shown を起こす）
         With gFrmプリント範囲
             'ｲﾍﾞﾝﾄ作成( コントロール転送用 ) 
             AddHandler .Frmプリント範囲_ShownGo, AddressOf gFrmプリント範囲_ShownGo
@@ -393,7 +395,7 @@ Public Class mFrmMT1251
 
             '名称セット
             .CntHP.mcntHP_NAME(0) = gHeaderTitle
-            .CntHP.mcntHP_NAME(1) = gstrName  '"会社名"
+            .CntHP.mcntHP_NAME(1) = gstrIni名称  '"会社名"
             .CntHP.mcntHP_NAME(2) = gstrVER          'Version
             .CntHP.mcntHP_NAME(3) = "店舗番号:"
             .CntHP.mcntHP_NAME(4) = Format(gintIni店舗, "####0")
@@ -506,6 +508,7 @@ Public Class mFrmMT1251
             .ShowDialog()
             ' ShowDialog above blocks until the dialog closes. Closing this form then runs the
             ' FormClosed cleanup.
+            Me.Enabled = True               'Mono は無効なフォームの Close を受け付けないため
             Me.Close()
         End With
 
@@ -559,6 +562,7 @@ Public Class mFrmMT1251
                 ' Close is called on both paths; a second Close on the reader has no further
                 ' effect.
                 srFile.Close()
+                Me.Enabled = True           'Mono は無効なフォームの Close を受け付けないため
                 Me.Close()
             End Try
         Else
