@@ -311,6 +311,11 @@ Public Class Frmプリント範囲
                 fnc入力Chk()
                 RaiseEvent Frmプリント範囲_Out(intKey)
         End Select
+        If intKey > 12 Then
+            'Shift を離したのは開いた画面の中なので、キー表示を戻す
+            CntFP.mblnShift = False
+            CntFP.cntsubFP_Disp(1)
+        End If
     End Sub
 
     Private Sub Frmプリント範囲_KeyDown(ByVal sender As Object, ByVal e As KeyEventArgs) Handles Me.KeyDown

@@ -28,4 +28,100 @@ Public Class DialogTests
         Assert.Equal("00002", IniValue("Xml担当者"))
     End Sub
 
+    <Fact>
+    Public Sub 店舗の大小逆_空欄_日付の誤りは出力キーでメッセージ17()
+        Dim lstMsg As New List(Of String)
+        Dim fncGet = Act(Sub() lstMsg.Add(FpMsg()))
+        IniReset()
+        Run("", WaitShown(),
+            Input(Function() Dlg().txt店舗From, "5"), Input(Function() Dlg().txt店舗To, "3"), Key(Keys.F5), fncGet,
+            Input(Function() Dlg().txt店舗To, "99999"), Input(Function() Dlg().txt店舗From, ""), Key(Keys.F8), fncGet,
+            Input(Function() Dlg().txt店舗From, "0"), Input(Function() Dlg().txt日付From, "2026/02/30"), Key(Keys.F7), fncGet,
+            Input(Function() Dlg().txt日付From, "2026/02/28"), Act(Sub() lstMsg.Add(Dlg().fnc入力Chk().ToString)),
+            Key(Keys.F1))
+        Dim strMsg17 As String = "入力に誤りがあります。入力内容を確認してください。"
+        Assert.Equal({strMsg17, strMsg17, strMsg17, "True"}, lstMsg)
+    End Sub
+
+    <Fact>
+    Public Sub F3で入力が初期値に戻る()
+        Dim strValues As String = ""
+        IniReset()
+        Run("", WaitShown(),
+            Input(Function() Dlg().txt店舗From, "2"), Input(Function() Dlg().txt部門To, "20"), Input(Function() Dlg().txt日付From, "2026/01/01"),
+            Act(Sub() Dlg().chk1_1.Checked = True), Key(Keys.F3),
+            Act(Sub()
+                    With Dlg()
+                        strValues = String.Join("|", .txt店舗From.Text, .txt店舗To.Text, .txt部門To.Text, .txt日付From.Text, .chk1_1.Checked)
+                    End With
+                End Sub),
+            Key(Keys.F1))
+        Assert.Equal("0|99999|9999|" & Format(Now, "yyyy/MM/dd") & "|False", strValues)
+    End Sub
+
+    <Fact>
+    Public Sub ShiftF1の担当者はマスターにあれば変わり終了で保存_なければ断る()
+        Dim lstHP As New List(Of String)
+        IniReset()
+        Dim lstMsg = Run("", WaitShown(),
+            Key(Keys.F1 Or Keys.Shift), OnForm("Frm担当者入力", Sub(frm) CType(frm, Frm担当者入力).txt担当者.Text = "5"), OnForm("Frm担当者入力", Sub(frm) Click(frm, "決定")),
+            Act(Sub() lstHP.Add(Dlg().CntHP.mcntHP_NAME(8))),
+            Key(Keys.F1 Or Keys.Shift), OnForm("Frm担当者入力", Sub(frm) CType(frm, Frm担当者入力).txt担当者.Text = "77"), OnForm("Frm担当者入力", Sub(frm) Click(frm, "決定")),
+            Answer("OK"), Act(Sub() lstHP.Add(Dlg().CntHP.mcntHP_NAME(8))),
+            Key(Keys.F1))
+        Assert.Equal({"00005", "00005"}, lstHP)
+        Assert.Equal({"担当者コード 77 は登録されていません。"}, lstMsg)
+        Assert.Equal("00005", IniValue("Xml担当者"))
+    End Sub
+
+    <Fact>
+    Public Sub 画面定義の変更は次の起動で効き_フラグ10は選択リストになる()
+        Dim strHP As String = ""
+        Dim blnText As Boolean = True
+        Dim strButton As String = ""
+        IniReset()
+        IO.File.Delete(gstrDefFile)
+        Run("", WaitShown(), Key(Keys.F1))
+        Dim strDef As String = IO.File.ReadAllText(gstrDefFile, SJIS)
+        strDef = strDef.Replace("セットマスター一覧表", "セット一覧（テスト）").Replace("<Xmlプリンター />", "<Xmlプリンター>PDF</Xmlプリンター>")
+        strDef = Text.RegularExpressions.Regex.Replace(strDef, "(<Xml部門>Dummy,[^,]*,)0001", "${1}0010")
+        IO.File.WriteAllText(gstrDefFile, strDef, SJIS)
+        Run("", WaitShown(),
+            Act(Sub()
+                    strHP = Dlg().CntHP.mcntHP_NAME(0) & "|" & Dlg().CntHP.mcntHP_NAME(11)
+                    blnText = Dlg().txt部門From.Visible
+                End Sub),
+            Act(Sub() CType(Dlg().Controls("btnFree6"), Button).PerformClick()),
+            OnForm("Frm部門選択", Sub(frm)
+                                   CType(frm, Frm部門選択).clbList.SetItemChecked(1, True)
+                                   Click(frm, "決定")
+                               End Sub),
+            Act(Sub() strButton = Dlg().Controls("btnFree6").Text),
+            Key(Keys.F1))
+        IO.File.Delete(gstrDefFile)
+        Assert.Equal("セット一覧（テスト）|PDF", strHP)
+        Assert.False(blnText)
+        Assert.Equal("選択(1)…", strButton)
+    End Sub
+
+    <Fact>
+    Public Sub 画面定義の記録が短いとメッセージ90で終わる()
+        IniReset()
+        IO.File.Delete(gstrDefFile)
+        Run("", WaitShown(), Key(Keys.F1))
+        Dim strDef As String = Text.RegularExpressions.Regex.Replace(IO.File.ReadAllText(gstrDefFile, SJIS), "<Xml店舗>Dummy,[^<]*</Xml店舗>", "<Xml店舗>Dummy,店舗コード,0001</Xml店舗>")
+        IO.File.WriteAllText(gstrDefFile, strDef, SJIS)
+        Dim lstMsg = Run("", Answer("OK"))
+        IO.File.Delete(gstrDefFile)
+        Assert.Equal({"画面定義ファイルに誤りがあります。起動できません。"}, lstMsg)
+    End Sub
+
+    <Fact>
+    Public Sub コマンドラインの最初の値が処理タイプになる()
+        Dim intType As Integer = -1
+        IniReset()
+        Run("3,abc", WaitShown(), Act(Sub() intType = gint処理タイプ), Key(Keys.F1))
+        Assert.Equal(3, intType)
+    End Sub
+
 End Class

@@ -90,6 +90,9 @@ Public Module ProgramDriver
                  Dim intNext As Integer = 0
                  Dim datLimit As Date = Now.AddSeconds(60)
                  Dim tmr As New Timer With {.Interval = 40}
+                 Dim ctlPost As New Control
+                 Dim blnPosted As Boolean
+                 ctlPost.CreateControl()
                  AddHandler tmr.Tick, Sub()
                                           For Each frm As Form In Application.OpenForms.Cast(Of Form).ToArray()
                                               If frm.GetType().Name = "MessageBoxForm" AndAlso frm.Tag Is Nothing Then
@@ -105,25 +108,31 @@ Public Module ProgramDriver
                                               Next
                                               Return
                                           End If
-                                          If intNext >= fncStep.Length Then
+                                          If blnPosted OrElse intNext >= fncStep.Length Then
                                               Return
                                           End If
-                                          Dim intI As Integer = intNext
-                                          intNext = intI + 1
-                                          Dim blnDone As Boolean = True
-                                          Try
-                                              blnDone = fncStep(intI)()
-                                          Catch ex As Exception
-                                              strErr = strErr & "step " & intI & ": " & ex.ToString() & vbLf
-                                          End Try
-                                          If Not blnDone AndAlso intNext = intI + 1 Then
-                                              intNext = intI
-                                          End If
+                                          '手順はメッセージとして流す（Mono は Tick の中では同じ Timer を起こさないため）
+                                          blnPosted = True
+                                          ctlPost.BeginInvoke(New MethodInvoker(Sub()
+                                                                                    blnPosted = False
+                                                                                    Dim intI As Integer = intNext
+                                                                                    intNext = intI + 1
+                                                                                    Dim blnDone As Boolean = True
+                                                                                    Try
+                                                                                        blnDone = fncStep(intI)()
+                                                                                    Catch ex As Exception
+                                                                                        strErr = strErr & "step " & intI & ": " & ex.ToString() & vbLf
+                                                                                    End Try
+                                                                                    If Not blnDone AndAlso intNext = intI + 1 Then
+                                                                                        intNext = intI
+                                                                                    End If
+                                                                                End Sub))
                                       End Sub
                  tmr.Start()
                  Application.Run(New mFrmMT1251)
                  tmr.Stop()
                  tmr.Dispose()
+                 ctlPost.Dispose()
              End Sub)
         Assert.True(strErr = "", strErr)
         Return lstMsg
