@@ -2521,6 +2521,7 @@ Public Class mFrmMT1251
             gFrmプリント範囲.CntFP.cntsubFP_Disp(6)
 
             '集計明細共通項目作成 
+            gFrm集計明細.subPara_new()         '前回の出力の条件を残さない
             Call sub集計明細_共通項目作成()
 
             'Where作成
