@@ -86,10 +86,15 @@ Public Class Frm集計明細
         mstrWhereInMaker = ""
     End Sub
 
-    Private Sub Frm集計明細_Shown(ByVal sender As Object, ByVal e As EventArgs) Handles Me.Shown
-        Me.Refresh()
-        sub集計()
-        Me.Close()
+    ''' <summary>表示されるたびに（Shown は最初の表示だけなので）集計して閉じる</summary>
+    Private Sub Frm集計明細_VisibleChanged(ByVal sender As Object, ByVal e As EventArgs) Handles Me.VisibleChanged
+        If Me.Visible Then
+            Me.BeginInvoke(New MethodInvoker(Sub()
+                                                 Me.Refresh()
+                                                 sub集計()
+                                                 Me.Close()
+                                             End Sub))
+        End If
     End Sub
 
     Private Sub btnCancel_Click(ByVal sender As Object, ByVal e As EventArgs) Handles btnCancel.Click

@@ -101,7 +101,7 @@ Public Module ProgramDriver
                                               End If
                                           Next
                                           If Now > datLimit Then
-                                              tmr.Stop()
+                                              '終わるまで毎回すべての画面を閉じる
                                               strErr = "timeout at step " & intNext
                                               For Each frm As Form In Application.OpenForms.Cast(Of Form).Reverse().ToArray()
                                                   frm.Close()

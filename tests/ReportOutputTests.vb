@@ -49,6 +49,7 @@ Public Class ReportOutputTests
         For Each strWord As String In {"セットマスター一覧表", "本店", "駅前店", "洗剤詰合せセット", "台所用洗剤", "1,320.00", "4901000000107", "総頁:"}
             Assert.Contains(strWord, strText)
         Next
+        Assert.DoesNotContain("現在庫", strText)
     End Sub
 
     <Fact>
