@@ -182,6 +182,12 @@ Public Class clsCommDB
     '************************************************************************************************
     Public Shared Function fncSelect(ByVal cnn As NpgsqlConnection, ByVal strSQL As String, ByVal ParamArray objPara() As Object) As DataTable
         Dim dtb As New DataTable
+        subFill(dtb, cnn, strSQL, objPara)
+        Return dtb
+    End Function
+
+    ''' <summary>ＳＱＬの結果を dtb に取り込む（列は名前で合わせる）</summary>
+    Public Shared Sub subFill(ByVal dtb As DataTable, ByVal cnn As NpgsqlConnection, ByVal strSQL As String, ByVal ParamArray objPara() As Object)
         Using cmd As New NpgsqlCommand(strSQL, cnn)
             For intI As Integer = 0 To objPara.Length - 1
                 cmd.Parameters.AddWithValue("p" & intI, objPara(intI))
@@ -190,7 +196,6 @@ Public Class clsCommDB
                 dad.Fill(dtb)
             End Using
         End Using
-        Return dtb
-    End Function
+    End Sub
 
 End Class

@@ -23,15 +23,10 @@ Public Class clsSETMF
                  "  FROM SETMF A" &
                  "  INNER JOIN SYOHN B ON B.KAISYA = A.KAISYA AND B.TENPO = A.TENPO AND B.CD = A.OYA" &
                  "  LEFT JOIN SYOHN C ON C.KAISYA = A.KAISYA AND C.TENPO = A.TENPO AND C.CD = A.KO" &
-                 " WHERE A.KAISYA = @KAISYA " & strWhere &
+                 " WHERE A.KAISYA = @p0 " & strWhere &
                  " ORDER BY A.TENPO, A.OYA, A.GYO"
         Try
-            Using cmd As New NpgsqlCommand(strSQL, mcnnMate)
-                cmd.Parameters.AddWithValue("KAISYA", mintKaisya)
-                Using dad As New NpgsqlDataAdapter(cmd)
-                    dad.Fill(dtbMain)
-                End Using
-            End Using
+            clsCommDB.subFill(dtbMain, mcnnMate, strSQL, mintKaisya)
             Return True
         Catch ex As Exception
             Return False

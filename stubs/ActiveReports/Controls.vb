@@ -66,38 +66,13 @@ Namespace DataDynamics.ActiveReports
 
     ''' <summary>The controls of a section in layout order; by index or by name.</summary>
     Public Class ControlCollection
-        Implements IEnumerable(Of ARControl)
-        Private ReadOnly mList As New List(Of ARControl)
+        Inherits List(Of ARControl)
 
-        Default Public ReadOnly Property Item(index As Integer) As ARControl
+        Default Public Overloads ReadOnly Property Item(name As String) As ARControl
             Get
-                Return mList(index)
+                Return Find(Function(c) String.Equals(c.Name, name, StringComparison.OrdinalIgnoreCase))
             End Get
         End Property
-
-        Default Public ReadOnly Property Item(name As String) As ARControl
-            Get
-                Return mList.Find(Function(c) String.Equals(c.Name, name, StringComparison.OrdinalIgnoreCase))
-            End Get
-        End Property
-
-        Public ReadOnly Property Count As Integer
-            Get
-                Return mList.Count
-            End Get
-        End Property
-
-        Public Sub Add(control As ARControl)
-            mList.Add(control)
-        End Sub
-
-        Public Function GetEnumerator() As IEnumerator(Of ARControl) Implements IEnumerable(Of ARControl).GetEnumerator
-            Return mList.GetEnumerator()
-        End Function
-
-        Private Function GetEnumerator1() As Collections.IEnumerator Implements Collections.IEnumerable.GetEnumerator
-            Return mList.GetEnumerator()
-        End Function
     End Class
 
     ''' <summary>One report field: a named value filled in FetchData.</summary>

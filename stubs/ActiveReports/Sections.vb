@@ -62,49 +62,16 @@ Namespace DataDynamics.ActiveReports
 
     ''' <summary>The sections of a report in layout order; by index or by name.</summary>
     Public Class SectionCollection
-        Implements IEnumerable(Of Section)
-        Private ReadOnly mList As New List(Of Section)
+        Inherits List(Of Section)
 
-        Default Public ReadOnly Property Item(index As Integer) As Section
+        Default Public Overloads ReadOnly Property Item(name As String) As Section
             Get
-                Return mList(index)
+                Return Find(Function(s) String.Equals(s.Name, name, StringComparison.OrdinalIgnoreCase))
             End Get
         End Property
-
-        Default Public ReadOnly Property Item(name As String) As Section
-            Get
-                Return mList.Find(Function(s) String.Equals(s.Name, name, StringComparison.OrdinalIgnoreCase))
-            End Get
-        End Property
-
-        Public ReadOnly Property Count As Integer
-            Get
-                Return mList.Count
-            End Get
-        End Property
-
-        Friend Sub Add(section As Section)
-            mList.Add(section)
-        End Sub
-
-        Friend Sub Clear()
-            mList.Clear()
-        End Sub
 
         Friend Function OfKind(Of T As Section)() As List(Of T)
-            Dim result As New List(Of T)
-            For Each s In mList
-                If TypeOf s Is T Then result.Add(DirectCast(s, T))
-            Next
-            Return result
-        End Function
-
-        Public Function GetEnumerator() As IEnumerator(Of Section) Implements IEnumerable(Of Section).GetEnumerator
-            Return mList.GetEnumerator()
-        End Function
-
-        Private Function GetEnumerator1() As Collections.IEnumerator Implements Collections.IEnumerable.GetEnumerator
-            Return mList.GetEnumerator()
+            Return ConvertAll(Function(s) TryCast(s, T)).FindAll(Function(s) s IsNot Nothing)
         End Function
     End Class
 
