@@ -105,6 +105,38 @@ Public Class DialogTests
     End Sub
 
     <Fact>
+    Public Sub 店舗の自由選択は選んだ店舗だけを自由選択と印字し_季節は名称の一覧を出す()
+        Dim strDir As String = TempDir()
+        Dim lstSeason As New List(Of String)
+        IniReset()
+        IO.File.Delete(gstrDefFile)
+        Run("", WaitShown(), Key(Keys.F1))
+        Dim strDef As String = IO.File.ReadAllText(gstrDefFile, SJIS)
+        strDef = Text.RegularExpressions.Regex.Replace(strDef, "(<Xml店舗>Dummy,[^,]*,)0001", "${1}0011")
+        strDef = Text.RegularExpressions.Regex.Replace(strDef, "(<Xml季節>Dummy,[^,]*,)0000", "${1}0010")
+        IO.File.WriteAllText(gstrDefFile, strDef, SJIS)
+        Run("", WaitShown(),
+            Act(Sub() Dlg().Controls("btnFree19").Focus()), Act(Sub() CType(Dlg().Controls("btnFree19"), Button).PerformClick()),
+            OnForm("Frm自由選択", Sub(frm)
+                                   lstSeason.AddRange(CType(frm, Frm自由選択).clbList.Items.Cast(Of String))
+                                   Click(frm, "決定")
+                               End Sub),
+            Act(Sub() CType(Dlg().Controls("btnFree1"), Button).PerformClick()),
+            OnForm("Frm店舗選択", Sub(frm)
+                                   CType(frm, Frm店舗選択).clbList.SetItemChecked(1, True)
+                                   Click(frm, "決定")
+                               End Sub),
+            Key(Keys.F7), SaveAs(IO.Path.Combine(strDir, "free.pdf")), Key(Keys.F1))
+        IO.File.Delete(gstrDefFile)
+        Assert.Equal({"1 春", "2 夏", "3 秋", "4 冬"}, lstSeason)
+        Dim psi As New Diagnostics.ProcessStartInfo("pdftotext", """" & IO.Path.Combine(strDir, "free.pdf") & """ -") With {.UseShellExecute = False, .RedirectStandardOutput = True, .StandardOutputEncoding = Text.Encoding.UTF8}
+        Dim strText As String = Diagnostics.Process.Start(psi).StandardOutput.ReadToEnd()
+        Assert.Contains("自由選択", strText)
+        Assert.Contains("駅前店", strText)
+        Assert.DoesNotContain("本店", strText)
+    End Sub
+
+    <Fact>
     Public Sub 画面定義の記録が短いとメッセージ90で終わる()
         IniReset()
         IO.File.Delete(gstrDefFile)
