@@ -91,25 +91,15 @@ Namespace DataDynamics.ActiveReports
             Return sData
         End Function
 
-        ''' <summary>The IPA Gothic TTF: as fontconfig names it, else the Debian package's path.</summary>
+        ''' <summary>The IPA Gothic TTF, as fontconfig names it.</summary>
         Private Shared Function FindFontFile() As String
-            Try
-                Dim psi As New Diagnostics.ProcessStartInfo("fc-match", "-f %{file} IPAGothic") With {
-                    .UseShellExecute = False, .RedirectStandardOutput = True, .CreateNoWindow = True}
-                Using p = Diagnostics.Process.Start(psi)
-                    Dim path = p.StandardOutput.ReadToEnd().Trim()
-                    p.WaitForExit()
-                    Dim known = path.IndexOf("ipa", StringComparison.OrdinalIgnoreCase) >= 0 OrElse path.IndexOf("japanese", StringComparison.OrdinalIgnoreCase) >= 0
-                    If known AndAlso path.EndsWith(".ttf", StringComparison.OrdinalIgnoreCase) AndAlso File.Exists(path) Then Return path
-                End Using
-            Catch ex As Exception
-                ' no fontconfig here: try the known places below
-            End Try
-            For Each path In {"/usr/share/fonts/opentype/ipafont-gothic/ipag.ttf",
-                              "/usr/share/fonts/truetype/fonts-japanese-gothic.ttf",
-                              IO.Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.Fonts), "ipag.ttf")}
-                If File.Exists(path) Then Return path
-            Next
+            Dim psi As New Diagnostics.ProcessStartInfo("fc-match", "-f %{file} IPAGothic") With {
+                .UseShellExecute = False, .RedirectStandardOutput = True, .CreateNoWindow = True}
+            Using p = Diagnostics.Process.Start(psi)
+                Dim path = p.StandardOutput.ReadToEnd().Trim()
+                p.WaitForExit()
+                If path.EndsWith(".ttf", StringComparison.OrdinalIgnoreCase) AndAlso File.Exists(path) Then Return path
+            End Using
             Throw New FileNotFoundException("IPA Gothic font (ipag.ttf) not found; install fonts-ipafont-gothic.")
         End Function
     End Class
