@@ -3,7 +3,8 @@
 '*　機能：　在庫移動を、呼出し元が指定したデータ種別と符号で、基準日まで店舗・商品ごとに合計し
 '*　　　　　gudtOutTable_1（GTENPO, GSYOHN, TOT1_KOSU）に入れる。進捗を表示し、中止できる。
 '*　　　　　絞込み：gPara基本 1:日付(lngTo まで) 3:店舗 6:部門 7:仕入先 8:メーカー 10:商品、
-'*　　　　　自由選択の店舗・部門・仕入先・メーカー、gblnTanaJanFlag で端末の在庫取得対象
+'*　　　　　自由選択の店舗・部門・仕入先・メーカー。gblnTanaJanFlag のときは端末の在庫取得対象
+'*　　　　　だけで店舗・商品を決め、店舗・部門・仕入先・メーカー・商品の絞込みは当てない
 '************************************************************************************************
 Public Class Frm集計明細
 
@@ -154,12 +155,14 @@ Public Class Frm集計明細
                  " INNER JOIN unnest(@SYUBETU, @SIGN) AS K(SYUBETU, SIGN) ON K.SYUBETU = Z.SYUBETU" &
                  " LEFT JOIN SYOHN S ON S.KAISYA = Z.KAISYA AND S.TENPO = Z.TENPO AND S.CD = Z.SYOHN" &
                  " WHERE Z.KAISYA = @KAISYA AND Z.HIDUKE <= @HIDUKE"
-        strSQL = strSQL & fncRange(cmd, "Z.TENPO", 3, mblnTenpoFree, mudtTENPO_SET)
-        strSQL = strSQL & fncRange(cmd, "S.BUMON", 6, mblnBumonFree, mudtBUMON_SET)
-        strSQL = strSQL & fncRange(cmd, "S.SIIRE", 7, mblnSiireFree, mudtSIIRE_SET)
-        strSQL = strSQL & fncRange(cmd, "S.MAKER", 8, mblnMakerFree, mudtMAKER_SET)
-        strSQL = strSQL & fncRange(cmd, "Z.SYOHN", 10, False, Nothing)
-        If gblnTanaJanFlag Then
+        If Not gblnTanaJanFlag Then
+            strSQL = strSQL & fncRange(cmd, "Z.TENPO", 3, mblnTenpoFree, mudtTENPO_SET)
+            strSQL = strSQL & fncRange(cmd, "S.BUMON", 6, mblnBumonFree, mudtBUMON_SET)
+            strSQL = strSQL & fncRange(cmd, "S.SIIRE", 7, mblnSiireFree, mudtSIIRE_SET)
+            strSQL = strSQL & fncRange(cmd, "S.MAKER", 8, mblnMakerFree, mudtMAKER_SET)
+            strSQL = strSQL & fncRange(cmd, "Z.SYOHN", 10, False, Nothing)
+        Else
+            '端末の在庫取得対象（読んだ行の店舗・子商品）だけで決まる：親商品の範囲は子商品に当てない
             cmd.Parameters.AddWithValue("TTENPO", gintIni店舗)
             cmd.Parameters.AddWithValue("TNMTNO", gintIni端末)
             strSQL = strSQL & " AND EXISTS (SELECT 1 FROM TANAKAN_WK W WHERE W.KAISYA = Z.KAISYA AND W.TTENPO = @TTENPO" &

@@ -20,7 +20,8 @@ Public Class StockTests
             Run("", WaitShown(), Act(Sub() Dlg().chk1_1.Checked = True),
                 Input(Function() Dlg().txt日付From, "2026/12/14"), Key(Keys.F8), SaveAs(IO.Path.Combine(strDir, "14.csv")),
                 Input(Function() Dlg().txt日付From, "2026/12/15"), Key(Keys.F8), SaveAs(IO.Path.Combine(strDir, "15.csv")),
-                Key(Keys.F1))
+                Input(Function() Dlg().txt商品From, "4901000000011"), Input(Function() Dlg().txt商品To, "4901000000011"),
+                Key(Keys.F8), SaveAs(IO.Path.Combine(strDir, "1set.csv")), Key(Keys.F1))
         Finally
             Sql("UPDATE SYOHN SET BUMON = 10 WHERE TENPO = 2 AND CD = 4901000000011; UPDATE SYOHN SET BUMON = 30 WHERE TENPO = 2 AND CD = 4901000000013")
         End Try
@@ -29,6 +30,9 @@ Public Class StockTests
                       "1,4901000000012,4901000000104,0", "1,4901000000012,4901000000105,12", "2,4901000000013,4901000000106,12",
                       "2,4901000000013,4901000000107,9", "2,4901000000011,4901000000101,30", "2,4901000000011,4901000000102,0"}, Stock(IO.Path.Combine(strDir, "15.csv")))
         Assert.Equal("2,4901000000011,4901000000101,40", Stock(IO.Path.Combine(strDir, "14.csv"))(7))
+        '親商品の範囲は子商品の在庫を絞らない
+        Assert.Equal({"1,4901000000011,4901000000101,37", "1,4901000000011,4901000000102,36", "2,4901000000011,4901000000101,30",
+                      "2,4901000000011,4901000000102,0"}, Stock(IO.Path.Combine(strDir, "1set.csv")))
     End Sub
 
     <Fact>
