@@ -31,6 +31,7 @@ Public Class Frmプリント範囲
     Public Fkey(24) As Boolean                      'True:使えるファンクションキー
     Public mblnChk_Cancel As Boolean                'True:次のフォーカス喪失ではチェックしない
     Public mblnERR_On As Boolean                    'True:入力エラーあり
+    Private mintERR_No As Integer                   '入力エラーの項目（0:なし）
     Public glngIni担当者 As Long
     Public chk1_1 As CheckBox
 
@@ -240,15 +241,21 @@ Public Class Frmプリント範囲
 
     '************************************************************************************************
     '*　機能：　入力チェック（表示している全項目）
-    '*　戻値:　True:正常 False:エラー（mblnERR_On、その項目のガイダンスを表示）
+    '*　戻値:　True:正常 False:エラー（mblnERR_On、その項目のガイダンスを表示。同じ項目の
+    '*　　　　　エラーが続く間は表示中のメッセージ（17 など）を残す）
     '************************************************************************************************
     Public Function fnc入力Chk() As Boolean
+        Dim intERR As Integer = mintERR_No
         mblnERR_On = False
+        mintERR_No = 0
         For intI As Integer = 1 To 23
             If gudt項目Data(intI).mintFlag = 1 AndAlso Not fnc項目Chk(intI) Then
                 mblnERR_On = True
-                CntFP.mcntFPstrMsg = gudt項目Data(intI).mstrMemo1.Trim
-                CntFP.cntsubFP_Disp(5)
+                mintERR_No = intI
+                If intI <> intERR Then
+                    CntFP.mcntFPstrMsg = gudt項目Data(intI).mstrMemo1.Trim
+                    CntFP.cntsubFP_Disp(5)
+                End If
                 Return False
             End If
         Next
@@ -346,6 +353,7 @@ Public Class Frmプリント範囲
             CType(mbox(2, intJ), CheckBox).Checked = False
         Next
         mblnERR_On = False
+        mintERR_No = 0
         CntFP.mcntFPstrMsg = ""
         CntFP.cntsubFP_Disp(5)
         RaiseEvent Frmプリント範囲_Disp_New_Go()
@@ -378,8 +386,10 @@ Public Class Frmプリント範囲
     '************************************************************************************************
     Private Sub subTxt_Enter(ByVal sender As Object, ByVal e As EventArgs)
         Dim intI As Integer = CInt(CType(sender, Control).Tag)
-        CntFP.mcntFPstrMsg = gudt項目Data(intI).mstrMemo1.Trim
-        CntFP.cntsubFP_Disp(5)
+        If Not mblnERR_On Then      '入力エラーの間はそのメッセージを残す
+            CntFP.mcntFPstrMsg = gudt項目Data(intI).mstrMemo1.Trim
+            CntFP.cntsubFP_Disp(5)
+        End If
         RaiseEvent Frmプリント範囲_Got(intI)
     End Sub
 

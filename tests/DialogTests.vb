@@ -32,15 +32,17 @@ Public Class DialogTests
     Public Sub 店舗の大小逆_空欄_日付の誤りは出力キーでメッセージ17()
         Dim lstMsg As New List(Of String)
         Dim fncGet = Act(Sub() lstMsg.Add(FpMsg()))
+        '利用者のように、出力キーの前に別の項目へ移る
+        Dim fncMove = Act(Sub() Dlg().txt部門From.Focus())
         IniReset()
         Run("", WaitShown(),
-            Input(Function() Dlg().txt店舗From, "5"), Input(Function() Dlg().txt店舗To, "3"), Key(Keys.F5), fncGet,
-            Input(Function() Dlg().txt店舗To, "99999"), Input(Function() Dlg().txt店舗From, ""), Key(Keys.F8), fncGet,
-            Input(Function() Dlg().txt店舗From, "0"), Input(Function() Dlg().txt日付From, "2026/02/30"), Key(Keys.F7), fncGet,
-            Input(Function() Dlg().txt日付From, "2026/02/28"), Act(Sub() lstMsg.Add(Dlg().fnc入力Chk().ToString)),
+            Input(Function() Dlg().txt店舗From, "5"), Input(Function() Dlg().txt店舗To, "3"), fncMove, fncGet, Key(Keys.F5), fncGet,
+            Input(Function() Dlg().txt店舗To, "99999"), Input(Function() Dlg().txt店舗From, ""), fncMove, Key(Keys.F8), fncGet,
+            Input(Function() Dlg().txt店舗From, "0"), Input(Function() Dlg().txt日付From, "2026/02/30"), fncMove, Key(Keys.F7), fncGet,
+            Input(Function() Dlg().txt日付From, "2026/02/28"), fncMove, fncGet, Act(Sub() lstMsg.Add(Dlg().fnc入力Chk().ToString)),
             Key(Keys.F1))
         Dim strMsg17 As String = "入力に誤りがあります。入力内容を確認してください。"
-        Assert.Equal({strMsg17, strMsg17, strMsg17, "True"}, lstMsg)
+        Assert.Equal({"店舗を設定してください。　０－９９９９９", strMsg17, strMsg17, strMsg17, "部門を設定してください。　０－９９９９", "True"}, lstMsg)
     End Sub
 
     <Fact>
