@@ -48,13 +48,8 @@ Public Class CsvConditionTests
     <Fact>
     Public Sub 自由選択した部門とメーカーのコードだけを読む()
         Dim strDir As String = TempDir()
-        IniReset()
-        IO.File.Delete(gstrDefFile)
-        Run("", WaitShown(), Key(Keys.F1))
-        Dim strDef As String = IO.File.ReadAllText(gstrDefFile, SJIS)
-        strDef = Text.RegularExpressions.Regex.Replace(strDef, "(<Xml部門>Dummy,[^,]*,)0001", "${1}0010")
-        strDef = Text.RegularExpressions.Regex.Replace(strDef, "(<Xmlメーカー>Dummy,[^,]*,)0001", "${1}0011")
-        IO.File.WriteAllText(gstrDefFile, strDef, SJIS)
+        DefEdit(Function(strDef) Text.RegularExpressions.Regex.Replace(Text.RegularExpressions.Regex.Replace(strDef, "(<Xml部門>Dummy,[^,]*,)0001", "${1}0010"),
+                                    "(<Xmlメーカー>Dummy,[^,]*,)0001", "${1}0011"))
         Dim fncPick = Function(intI As Integer, strForm As String, intRows() As Integer) New Func(Of Boolean)() {
             Act(Sub() CType(Dlg().Controls("btnFree" & intI), Button).PerformClick()),
             OnForm(strForm, Sub(frm)

@@ -81,13 +81,8 @@ Public Class DialogTests
         Dim strHP As String = ""
         Dim blnText As Boolean = True
         Dim strButton As String = ""
-        IniReset()
-        IO.File.Delete(gstrDefFile)
-        Run("", WaitShown(), Key(Keys.F1))
-        Dim strDef As String = IO.File.ReadAllText(gstrDefFile, SJIS)
-        strDef = strDef.Replace("セットマスター一覧表", "セット一覧（テスト）").Replace("<Xmlプリンター />", "<Xmlプリンター>PDF</Xmlプリンター>")
-        strDef = Text.RegularExpressions.Regex.Replace(strDef, "(<Xml部門>Dummy,[^,]*,)0001", "${1}0010")
-        IO.File.WriteAllText(gstrDefFile, strDef, SJIS)
+        DefEdit(Function(strDef) Text.RegularExpressions.Regex.Replace(strDef.Replace("セットマスター一覧表", "セット一覧（テスト）").Replace("<Xmlプリンター />", "<Xmlプリンター>PDF</Xmlプリンター>"),
+                                    "(<Xml部門>Dummy,[^,]*,)0001", "${1}0010"))
         Run("", WaitShown(),
             Act(Sub()
                     strHP = Dlg().CntHP.mcntHP_NAME(0) & "|" & Dlg().CntHP.mcntHP_NAME(11)
@@ -110,13 +105,8 @@ Public Class DialogTests
     Public Sub 店舗の自由選択は選んだ店舗だけを自由選択と印字し_季節は名称の一覧を出す()
         Dim strDir As String = TempDir()
         Dim lstSeason As New List(Of String)
-        IniReset()
-        IO.File.Delete(gstrDefFile)
-        Run("", WaitShown(), Key(Keys.F1))
-        Dim strDef As String = IO.File.ReadAllText(gstrDefFile, SJIS)
-        strDef = Text.RegularExpressions.Regex.Replace(strDef, "(<Xml店舗>Dummy,[^,]*,)0001", "${1}0011")
-        strDef = Text.RegularExpressions.Regex.Replace(strDef, "(<Xml季節>Dummy,[^,]*,)0000", "${1}0010")
-        IO.File.WriteAllText(gstrDefFile, strDef, SJIS)
+        DefEdit(Function(strDef) Text.RegularExpressions.Regex.Replace(Text.RegularExpressions.Regex.Replace(strDef, "(<Xml店舗>Dummy,[^,]*,)0001", "${1}0011"),
+                                    "(<Xml季節>Dummy,[^,]*,)0000", "${1}0010"))
         Run("", WaitShown(),
             Act(Sub() Dlg().Controls("btnFree19").Focus()), Act(Sub() CType(Dlg().Controls("btnFree19"), Button).PerformClick()),
             OnForm("Frm自由選択", Sub(frm)
@@ -140,11 +130,7 @@ Public Class DialogTests
 
     <Fact>
     Public Sub 画面定義の記録が短いとメッセージ90で終わる()
-        IniReset()
-        IO.File.Delete(gstrDefFile)
-        Run("", WaitShown(), Key(Keys.F1))
-        Dim strDef As String = Text.RegularExpressions.Regex.Replace(IO.File.ReadAllText(gstrDefFile, SJIS), "<Xml店舗>Dummy,[^<]*</Xml店舗>", "<Xml店舗>Dummy,店舗コード,0001</Xml店舗>")
-        IO.File.WriteAllText(gstrDefFile, strDef, SJIS)
+        DefEdit(Function(strDef) Text.RegularExpressions.Regex.Replace(strDef, "<Xml店舗>Dummy,[^<]*</Xml店舗>", "<Xml店舗>Dummy,店舗コード,0001</Xml店舗>"))
         Dim lstMsg = Run("", Answer("OK"))
         IO.File.Delete(gstrDefFile)
         Assert.Equal({"画面定義ファイルに誤りがあります。起動できません。"}, lstMsg)

@@ -59,6 +59,14 @@ Public Module ProgramDriver
         IO.File.WriteAllBytes(gstrIniFile, SJIS.GetBytes(strXml))
     End Sub
 
+    ''' <summary>共通設定を戻して一度起動し（画面定義ファイルが書かれる）、その画面定義を fncEdit で書き換える</summary>
+    Public Sub DefEdit(ByVal fncEdit As Func(Of String, String))
+        IniReset()
+        IO.File.Delete(gstrDefFile)
+        Run("", WaitShown(), Key(Keys.F1))
+        IO.File.WriteAllText(gstrDefFile, fncEdit(IO.File.ReadAllText(gstrDefFile, SJIS)), SJIS)
+    End Sub
+
     ''' <summary>共通設定ファイルの項目の値</summary>
     Public Function IniValue(ByVal strField As String) As String
         Dim m = Text.RegularExpressions.Regex.Match(IO.File.ReadAllText(gstrIniFile, SJIS), "<" & strField & ">([^<]*)</" & strField & ">")
