@@ -1839,7 +1839,7 @@ Public Class mFrmMT1251
     ''' PDF, 8 CSV. Every output first runs the condition check, then the data fetch.
     ''' </summary>
     Private Sub gFrmプリント範囲_Out(ByVal e As Integer)
-        ' A new report form is created on each call and released after it is shown once.
+        ' A new report form is created on each call and disposed after it is shown once.
         Dim frmRPT As New mFrmRptPrint
         With gFrmプリント範囲
 
@@ -1856,6 +1856,7 @@ Public Class mFrmMT1251
                 Case 17     '17:設定　　
                     Dim obj設定 As New FrmMT1251_設定()
                     obj設定.ShowDialog()
+                    obj設定.Dispose()
                     obj設定 = Nothing
 
                     gFrmプリント範囲.CntFP.cntsubFP_Disp(1)
@@ -1877,6 +1878,7 @@ Public Class mFrmMT1251
                             ' for direct print, 3 for PDF.
                             gintPrintType = 1
                             frmRPT.ShowDialog()
+                            frmRPT.Dispose()
                             frmRPT = Nothing
                         End If
                     End If
@@ -1896,6 +1898,7 @@ Public Class mFrmMT1251
                             gFrmプリント範囲.CntFP.cntsubFP_Disp(5)
                             gFrmプリント範囲.CntFP.Refresh()
                             frmRPT.ShowDialog()
+                            frmRPT.Dispose()
                             frmRPT = Nothing
                             With gobjCommDB
                                 If .FncGET_MSG(25, 25) = True Then
@@ -1922,6 +1925,7 @@ Public Class mFrmMT1251
                             If subPDFFile_Out() = 0 Then
                                 gintPrintType = 3
                                 frmRPT.ShowDialog()
+                                frmRPT.Dispose()
                                 frmRPT = Nothing
                             End If
                         Else
