@@ -9,7 +9,7 @@ Public Class RptMT1251_Out
 
     Private mintI As Integer = 0
     '--データ行カウンタ
-    Private i As Integer = 1
+    Private mintDataCnt As Integer = 1
     Private mintGyo As Integer
     Private mintDataMax As Integer
     ''' <summary>
@@ -17,7 +17,7 @@ Public Class RptMT1251_Out
     ''' New. Rows added afterwards are never fetched, and a later row count does not change this
     ''' limit.
     ''' </summary>
-    Private mintDitailMax As Integer = gdtbMain.Rows.Count
+    Private mintDetailMax As Integer = gdtbMain.Rows.Count
 
     Private mintMaxPage As Integer
     Private mintPage As Integer
@@ -99,7 +99,7 @@ Public Class RptMT1251_Out
 
         ' Resets the counters used while printing. The row cursor mintI is not reset here, so a
         ' second run on the same instance starts past the end.
-        i = 0
+        mintDataCnt = 0
         mintPage = 0
         mintGyo = 0
         mbln1LinePrint = True
@@ -116,7 +116,7 @@ Public Class RptMT1251_Out
 
         ' The progress bar maximum is the detail row count. FetchData reports each fetched row
         ' against it.
-        gcntFP.mcntFPintPbar(0) = mintDitailMax
+        gcntFP.mcntFPintPbar(0) = mintDetailMax
         '//////////////////////////////////////////////////////////////
     End Sub
 
@@ -124,52 +124,52 @@ Public Class RptMT1251_Out
     ''' Called once per record. Each call copies one gdtbMain row into the fields, or sets EOF when
     ''' the rows run out.
     ''' </summary>
-    Private Sub RptMt0713_Out2_FetchData(ByVal sender As Object, ByVal eArgs As DataDynamics.ActiveReports.ActiveReport.FetchEventArgs) Handles MyBase.FetchData
+    Private Sub RptMt1251_Out_FetchData(ByVal sender As Object, ByVal eArgs As DataDynamics.ActiveReports.ActiveReport.FetchEventArgs) Handles MyBase.FetchData
         Dim intResult As Integer = 0
-        Dim DataRow As DataRow
+        Dim udtRow As DataRow
 
         ' mintI is past the last row, so the report ends. When gdtbMain is empty this is true on
         ' the first call and no detail prints.
-        If mintI > mintDitailMax - 1 Then
+        If mintI > mintDetailMax - 1 Then
             eArgs.EOF = True
             Return
         End If
 
         ' Rows are sent in table order. Nothing here sorts them, so any grouping on TENPO_KEY or
         ' SETMF_KEY sees rows in the order gdtbMain holds them.
-        DataRow = gdtbMain.Rows(mintI)
+        udtRow = gdtbMain.Rows(mintI)
         ' CInt and CStr on these columns throw on DBNull. TENPO, SYOHN, BUMON, NM, SNM and SJAN
         ' must be non-null in every row.
-        Fields("TENPO_KEY").Value = CInt(DataRow("TENPO"))        '店
+        Fields("TENPO_KEY").Value = CInt(udtRow("TENPO"))        '店
         ' Group key that is unique per store and parent product: the store is shifted left by
         ' thirteen decimal digits and the product code added. Example: store 12 and product
         ' 4901234567890 give 12 * 10000000000000 + 4901234567890 = 124901234567890. Two stores
         ' only stay apart while the product code is below 10000000000000. The product is Long
         ' because CInt times a Long literal is computed as Long.
-        Fields("SETMF_KEY").Value = CInt(DataRow("TENPO")) * 10000000000000L + CLng(DataRow("SYOHN"))
+        Fields("SETMF_KEY").Value = CInt(udtRow("TENPO")) * 10000000000000L + CLng(udtRow("SYOHN"))
 
         ' No leading zeros are added, so store 7 prints as "7".
-        Fields("TENPOCD").Value = Format(DataRow("TENPO"), "####0") '店コード
-        Fields("TENPONM").Value = fncTenpo_Nm_Get(CInt(DataRow("TENPO"))) '店名
-        Fields("SYOHN").Value = Format(DataRow("SYOHN"), "#0")      '商品
-        Fields("SYOHNNM").Value = CStr(DataRow("NM"))
-        Fields("BUMONNM").Value = fncBumon_Nm_Get(CInt(DataRow("BUMON"))) '部門名
+        Fields("TENPOCD").Value = Format(udtRow("TENPO"), "####0") '店コード
+        Fields("TENPONM").Value = fncTenpo_Nm_Get(CInt(udtRow("TENPO"))) '店名
+        Fields("SYOHN").Value = Format(udtRow("SYOHN"), "#0")      '商品
+        Fields("SYOHNNM").Value = CStr(udtRow("NM"))
+        Fields("BUMONNM").Value = fncBumon_Nm_Get(CInt(udtRow("BUMON"))) '部門名
         '//形式を付ける
-        Fields("DKIN").Value = Format(DataRow("DKIN"), "#,##0.00")
-        Fields("DKINS").Value = Format(DataRow("DKINS"), "#,##0.00")
+        Fields("DKIN").Value = Format(udtRow("DKIN"), "#,##0.00")
+        Fields("DKINS").Value = Format(udtRow("DKINS"), "#,##0.00")
         ' Amounts are printed as whole numbers with separators, so 12345 prints as "12,345".
-        Fields("UKIN").Value = Format(DataRow("UKIN"), "#,##0")
-        Fields("UKINS").Value = Format(DataRow("UKINS"), "#,##0")
-        Fields("JAN").Value = Format(DataRow("SJAN"), "#0")         '商品
-        Fields("JANNM").Value = CStr(DataRow("SNM"))
-        Fields("KOSU").Value = Format(DataRow("SKOSU"), "#,##0")
-        Fields("SDKIN").Value = Format(DataRow("SDKIN"), "#,##0.00")
-        Fields("SDKINS").Value = Format(DataRow("SDKINS"), "#,##0.00")
-        Fields("SUKIN").Value = Format(DataRow("SUKIN"), "#,##0")
-        Fields("SUKINS").Value = Format(DataRow("SUKINS"), "#,##0")
+        Fields("UKIN").Value = Format(udtRow("UKIN"), "#,##0")
+        Fields("UKINS").Value = Format(udtRow("UKINS"), "#,##0")
+        Fields("JAN").Value = Format(udtRow("SJAN"), "#0")         '商品
+        Fields("JANNM").Value = CStr(udtRow("SNM"))
+        Fields("KOSU").Value = Format(udtRow("SKOSU"), "#,##0")
+        Fields("SDKIN").Value = Format(udtRow("SDKIN"), "#,##0.00")
+        Fields("SDKINS").Value = Format(udtRow("SDKINS"), "#,##0.00")
+        Fields("SUKIN").Value = Format(udtRow("SUKIN"), "#,##0")
+        Fields("SUKINS").Value = Format(udtRow("SUKINS"), "#,##0")
         ' Stock is looked up by the child item's code (SJAN), not the parent product. It is filled
         ' even when stock is not printed, because only the labels are hidden.
-        Fields("ZAIKO").Value = Fnc在庫取得(CInt(DataRow("TENPO")), CLng(DataRow("SJAN")))
+        Fields("ZAIKO").Value = Fnc在庫取得(CInt(udtRow("TENPO")), CLng(udtRow("SJAN")))
 
         ' Must advance after the fields are filled. Otherwise the same row would be fetched again
         ' and EOF would never be reached.
@@ -225,7 +225,7 @@ Public Class RptMT1251_Out
         Dim strSort As String = " POSY "
 
         '検索条件抽出
-        Call subdtbTilet_New_Set(dtbTitle)
+        Call subdtbTitle_New_Set(dtbTitle)
         ' Starts at -1 and is raised once per stored row. Afterwards it is the index of the last
         ' row, or -1 when no condition was stored, in which case nothing is placed in the header.
         i = -1
@@ -355,7 +355,7 @@ Public Class RptMT1251_Out
     ''' The last column is named "To", while rows write "TO". DataRow column lookup ignores case
     ''' when no other column differs only by case, so both refer to the same column.
     ''' </summary>
-    Private Sub subdtbTilet_New_Set(ByRef dtbtitle As DataTable)
+    Private Sub subdtbTitle_New_Set(ByRef dtbtitle As DataTable)
 
         dtbtitle.Clear()
         dtbtitle.Columns.Add("NAME", GetType(System.String))

@@ -777,56 +777,53 @@ Public Class mFrmMT1251
     Private Sub subチェックボックス定義変換処理(ByVal strData() As String, ByVal intI As Integer)
         ' Strings are assigned to numeric and Boolean fields through implicit conversion: "1"
         ' becomes True and "0" becomes False, while text that is not numeric throws.
-        Dim intK As Integer
 
-        intK = intI '
+        gudtチェックボックス項目Data(intI).mintFlag = strData(1)
+        gudtチェックボックス項目Data(intI).mstrGbxNm = strData(2)
+        gudtチェックボックス項目Data(intI).mintLocationX = strData(3)
+        gudtチェックボックス項目Data(intI).mintLocationY = strData(4)
+        gudtチェックボックス項目Data(intI).mintSizeWidth = strData(5)
+        gudtチェックボックス項目Data(intI).mintSizeHeight = strData(6)
 
-        gudtチェックボックス項目Data(intK).mintFlag = strData(1)
-        gudtチェックボックス項目Data(intK).mstrGbxNm = strData(2)
-        gudtチェックボックス項目Data(intK).mintLocationX = strData(3)
-        gudtチェックボックス項目Data(intK).mintLocationY = strData(4)
-        gudtチェックボックス項目Data(intK).mintSizeWidth = strData(5)
-        gudtチェックボックス項目Data(intK).mintSizeHeight = strData(6)
+        gudtチェックボックス項目Data(intI).mblnchkNm1Flag = strData(7)
+        gudtチェックボックス項目Data(intI).mintchkNm1_X = strData(8)
+        gudtチェックボックス項目Data(intI).mintchkNm1_Y = strData(9)
+        gudtチェックボックス項目Data(intI).mstrchkNm1 = strData(10).Trim
 
-        gudtチェックボックス項目Data(intK).mblnchkNm1Flag = strData(7)
-        gudtチェックボックス項目Data(intK).mintchkNm1_X = strData(8)
-        gudtチェックボックス項目Data(intK).mintchkNm1_Y = strData(9)
-        gudtチェックボックス項目Data(intK).mstrchkNm1 = strData(10).Trim
+        gudtチェックボックス項目Data(intI).mblnchkNm2Flag = strData(11)
+        gudtチェックボックス項目Data(intI).mintchkNm2_X = strData(12)
+        gudtチェックボックス項目Data(intI).mintchkNm2_Y = strData(13)
+        gudtチェックボックス項目Data(intI).mstrchkNm2 = strData(14).Trim
 
-        gudtチェックボックス項目Data(intK).mblnchkNm2Flag = strData(11)
-        gudtチェックボックス項目Data(intK).mintchkNm2_X = strData(12)
-        gudtチェックボックス項目Data(intK).mintchkNm2_Y = strData(13)
-        gudtチェックボックス項目Data(intK).mstrchkNm2 = strData(14).Trim
+        gudtチェックボックス項目Data(intI).mblnchkNm3Flag = strData(15)
+        gudtチェックボックス項目Data(intI).mintchkNm3_X = strData(16)
+        gudtチェックボックス項目Data(intI).mintchkNm3_Y = strData(17)
+        gudtチェックボックス項目Data(intI).mstrchkNm3 = strData(18).Trim
 
-        gudtチェックボックス項目Data(intK).mblnchkNm3Flag = strData(15)
-        gudtチェックボックス項目Data(intK).mintchkNm3_X = strData(16)
-        gudtチェックボックス項目Data(intK).mintchkNm3_Y = strData(17)
-        gudtチェックボックス項目Data(intK).mstrchkNm3 = strData(18).Trim
+        gudtチェックボックス項目Data(intI).mblnchkNm4Flag = strData(19)
+        gudtチェックボックス項目Data(intI).mintchkNm4_X = strData(20)
+        gudtチェックボックス項目Data(intI).mintchkNm4_Y = strData(21)
+        gudtチェックボックス項目Data(intI).mstrchkNm4 = strData(22).Trim
 
-        gudtチェックボックス項目Data(intK).mblnchkNm4Flag = strData(19)
-        gudtチェックボックス項目Data(intK).mintchkNm4_X = strData(20)
-        gudtチェックボックス項目Data(intK).mintchkNm4_Y = strData(21)
-        gudtチェックボックス項目Data(intK).mstrchkNm4 = strData(22).Trim
+        gudtチェックボックス項目Data(intI).mblnchkNm5Flag = strData(23)
+        gudtチェックボックス項目Data(intI).mintchkNm5_X = strData(24)
+        gudtチェックボックス項目Data(intI).mintchkNm5_Y = strData(25)
+        gudtチェックボックス項目Data(intI).mstrchkNm5 = strData(26).Trim
 
-        gudtチェックボックス項目Data(intK).mblnchkNm5Flag = strData(23)
-        gudtチェックボックス項目Data(intK).mintchkNm5_X = strData(24)
-        gudtチェックボックス項目Data(intK).mintchkNm5_Y = strData(25)
-        gudtチェックボックス項目Data(intK).mstrchkNm5 = strData(26).Trim
+        gudtチェックボックス項目Data(intI).mblnchkNm6Flag = strData(27)
+        gudtチェックボックス項目Data(intI).mintchkNm6_X = strData(28)
+        gudtチェックボックス項目Data(intI).mintchkNm6_Y = strData(29)
+        gudtチェックボックス項目Data(intI).mstrchkNm6 = strData(30).Trim
 
-        gudtチェックボックス項目Data(intK).mblnchkNm6Flag = strData(27)
-        gudtチェックボックス項目Data(intK).mintchkNm6_X = strData(28)
-        gudtチェックボックス項目Data(intK).mintchkNm6_Y = strData(29)
-        gudtチェックボックス項目Data(intK).mstrchkNm6 = strData(30).Trim
+        gudtチェックボックス項目Data(intI).mblnchkNm7Flag = strData(31)
+        gudtチェックボックス項目Data(intI).mintchkNm7_X = strData(32)
+        gudtチェックボックス項目Data(intI).mintchkNm7_Y = strData(33)
+        gudtチェックボックス項目Data(intI).mstrchkNm7 = strData(34).Trim
 
-        gudtチェックボックス項目Data(intK).mblnchkNm7Flag = strData(31)
-        gudtチェックボックス項目Data(intK).mintchkNm7_X = strData(32)
-        gudtチェックボックス項目Data(intK).mintchkNm7_Y = strData(33)
-        gudtチェックボックス項目Data(intK).mstrchkNm7 = strData(34).Trim
-
-        gudtチェックボックス項目Data(intK).mblnchkNm8Flag = strData(35)
-        gudtチェックボックス項目Data(intK).mintchkNm8_X = strData(36)
-        gudtチェックボックス項目Data(intK).mintchkNm8_Y = strData(37)
-        gudtチェックボックス項目Data(intK).mstrchkNm8 = strData(38).Trim
+        gudtチェックボックス項目Data(intI).mblnchkNm8Flag = strData(35)
+        gudtチェックボックス項目Data(intI).mintchkNm8_X = strData(36)
+        gudtチェックボックス項目Data(intI).mintchkNm8_Y = strData(37)
+        gudtチェックボックス項目Data(intI).mstrchkNm8 = strData(38).Trim
 
 
     End Sub
@@ -838,56 +835,53 @@ Public Class mFrmMT1251
     '*  備考:
     '************************************************************************************************
     Private Sub subラジオボックス定義変換処理(ByVal strData() As String, ByVal intI As Integer)
-        Dim intK As Integer
 
-        intK = intI '
+        gudtラジオボックス項目Data(intI).mintFlag = strData(1)
+        gudtラジオボックス項目Data(intI).mstrGbxNm = strData(2)
+        gudtラジオボックス項目Data(intI).mintLocationX = strData(3)
+        gudtラジオボックス項目Data(intI).mintLocationY = strData(4)
+        gudtラジオボックス項目Data(intI).mintSizeWidth = strData(5)
+        gudtラジオボックス項目Data(intI).mintSizeHeight = strData(6)
 
-        gudtラジオボックス項目Data(intK).mintFlag = strData(1)
-        gudtラジオボックス項目Data(intK).mstrGbxNm = strData(2)
-        gudtラジオボックス項目Data(intK).mintLocationX = strData(3)
-        gudtラジオボックス項目Data(intK).mintLocationY = strData(4)
-        gudtラジオボックス項目Data(intK).mintSizeWidth = strData(5)
-        gudtラジオボックス項目Data(intK).mintSizeHeight = strData(6)
+        gudtラジオボックス項目Data(intI).mblnchkNm1Flag = strData(7)
+        gudtラジオボックス項目Data(intI).mintchkNm1_X = strData(8)
+        gudtラジオボックス項目Data(intI).mintchkNm1_Y = strData(9)
+        gudtラジオボックス項目Data(intI).mstrchkNm1 = strData(10).Trim
 
-        gudtラジオボックス項目Data(intK).mblnchkNm1Flag = strData(7)
-        gudtラジオボックス項目Data(intK).mintchkNm1_X = strData(8)
-        gudtラジオボックス項目Data(intK).mintchkNm1_Y = strData(9)
-        gudtラジオボックス項目Data(intK).mstrchkNm1 = strData(10).Trim
+        gudtラジオボックス項目Data(intI).mblnchkNm2Flag = strData(11)
+        gudtラジオボックス項目Data(intI).mintchkNm2_X = strData(12)
+        gudtラジオボックス項目Data(intI).mintchkNm2_Y = strData(13)
+        gudtラジオボックス項目Data(intI).mstrchkNm2 = strData(14).Trim
 
-        gudtラジオボックス項目Data(intK).mblnchkNm2Flag = strData(11)
-        gudtラジオボックス項目Data(intK).mintchkNm2_X = strData(12)
-        gudtラジオボックス項目Data(intK).mintchkNm2_Y = strData(13)
-        gudtラジオボックス項目Data(intK).mstrchkNm2 = strData(14).Trim
+        gudtラジオボックス項目Data(intI).mblnchkNm3Flag = strData(15)
+        gudtラジオボックス項目Data(intI).mintchkNm3_X = strData(16)
+        gudtラジオボックス項目Data(intI).mintchkNm3_Y = strData(17)
+        gudtラジオボックス項目Data(intI).mstrchkNm3 = strData(18).Trim
 
-        gudtラジオボックス項目Data(intK).mblnchkNm3Flag = strData(15)
-        gudtラジオボックス項目Data(intK).mintchkNm3_X = strData(16)
-        gudtラジオボックス項目Data(intK).mintchkNm3_Y = strData(17)
-        gudtラジオボックス項目Data(intK).mstrchkNm3 = strData(18).Trim
+        gudtラジオボックス項目Data(intI).mblnchkNm4Flag = strData(19)
+        gudtラジオボックス項目Data(intI).mintchkNm4_X = strData(20)
+        gudtラジオボックス項目Data(intI).mintchkNm4_Y = strData(21)
+        gudtラジオボックス項目Data(intI).mstrchkNm4 = strData(22).Trim
 
-        gudtラジオボックス項目Data(intK).mblnchkNm4Flag = strData(19)
-        gudtラジオボックス項目Data(intK).mintchkNm4_X = strData(20)
-        gudtラジオボックス項目Data(intK).mintchkNm4_Y = strData(21)
-        gudtラジオボックス項目Data(intK).mstrchkNm4 = strData(22).Trim
+        gudtラジオボックス項目Data(intI).mblnchkNm5Flag = strData(23)
+        gudtラジオボックス項目Data(intI).mintchkNm5_X = strData(24)
+        gudtラジオボックス項目Data(intI).mintchkNm5_Y = strData(25)
+        gudtラジオボックス項目Data(intI).mstrchkNm5 = strData(26).Trim
 
-        gudtラジオボックス項目Data(intK).mblnchkNm5Flag = strData(23)
-        gudtラジオボックス項目Data(intK).mintchkNm5_X = strData(24)
-        gudtラジオボックス項目Data(intK).mintchkNm5_Y = strData(25)
-        gudtラジオボックス項目Data(intK).mstrchkNm5 = strData(26).Trim
+        gudtラジオボックス項目Data(intI).mblnchkNm6Flag = strData(27)
+        gudtラジオボックス項目Data(intI).mintchkNm6_X = strData(28)
+        gudtラジオボックス項目Data(intI).mintchkNm6_Y = strData(29)
+        gudtラジオボックス項目Data(intI).mstrchkNm6 = strData(30).Trim
 
-        gudtラジオボックス項目Data(intK).mblnchkNm6Flag = strData(27)
-        gudtラジオボックス項目Data(intK).mintchkNm6_X = strData(28)
-        gudtラジオボックス項目Data(intK).mintchkNm6_Y = strData(29)
-        gudtラジオボックス項目Data(intK).mstrchkNm6 = strData(30).Trim
+        gudtラジオボックス項目Data(intI).mblnchkNm7Flag = strData(31)
+        gudtラジオボックス項目Data(intI).mintchkNm7_X = strData(32)
+        gudtラジオボックス項目Data(intI).mintchkNm7_Y = strData(33)
+        gudtラジオボックス項目Data(intI).mstrchkNm7 = strData(34).Trim
 
-        gudtラジオボックス項目Data(intK).mblnchkNm7Flag = strData(31)
-        gudtラジオボックス項目Data(intK).mintchkNm7_X = strData(32)
-        gudtラジオボックス項目Data(intK).mintchkNm7_Y = strData(33)
-        gudtラジオボックス項目Data(intK).mstrchkNm7 = strData(34).Trim
-
-        gudtラジオボックス項目Data(intK).mblnchkNm8Flag = strData(35)
-        gudtラジオボックス項目Data(intK).mintchkNm8_X = strData(36)
-        gudtラジオボックス項目Data(intK).mintchkNm8_Y = strData(37)
-        gudtラジオボックス項目Data(intK).mstrchkNm8 = strData(38).Trim
+        gudtラジオボックス項目Data(intI).mblnchkNm8Flag = strData(35)
+        gudtラジオボックス項目Data(intI).mintchkNm8_X = strData(36)
+        gudtラジオボックス項目Data(intI).mintchkNm8_Y = strData(37)
+        gudtラジオボックス項目Data(intI).mstrchkNm8 = strData(38).Trim
 
     End Sub
     '************************************************************************************************
@@ -899,43 +893,40 @@ Public Class mFrmMT1251
     '************************************************************************************************
     Private Sub sub各項目定義変換処理(ByVal strData() As String, ByVal intI As Integer)
         ' Copies one item record into gudt項目Data. Indexes up to 18 must exist.
-        Dim intK As Integer
 
-        intK = intI '
-
-        gudt項目Data(intK).mstrName = strData(1)
-        gudt項目Data(intK).mintFlag = strData(2)
-        gudt項目Data(intK).mintKey = strData(3)
-        gudt項目Data(intK).mintPosX = strData(4)
-        gudt項目Data(intK).mintPosY = strData(5)
-        gudt項目Data(intK).mintIndex = strData(6)
-        gudt項目Data(intK).mintTabStop = strData(7)
-        gudt項目Data(intK).mintHome = strData(8)
-        gudt項目Data(intK).mintOrder = strData(9)
-        gudt項目Data(intK).mintNoteFlag = strData(10)
-        gudt項目Data(intK).mstrNoteContents = strData(11)
+        gudt項目Data(intI).mstrName = strData(1)
+        gudt項目Data(intI).mintFlag = strData(2)
+        gudt項目Data(intI).mintKey = strData(3)
+        gudt項目Data(intI).mintPosX = strData(4)
+        gudt項目Data(intI).mintPosY = strData(5)
+        gudt項目Data(intI).mintIndex = strData(6)
+        gudt項目Data(intI).mintTabStop = strData(7)
+        gudt項目Data(intI).mintHome = strData(8)
+        gudt項目Data(intI).mintOrder = strData(9)
+        gudt項目Data(intI).mintNoteFlag = strData(10)
+        gudt項目Data(intI).mstrNoteContents = strData(11)
         '
-        If gudt項目Data(intK).mintFlag = 1 Then
+        If gudt項目Data(intI).mintFlag = 1 Then
             ' ToTxtFlag is kept only when the item flag is exactly 1. Otherwise it is 0, which
             ' makes the filter use the From code alone.
-            gudt項目Data(intK).mintToTxtFlag = strData(12)
+            gudt項目Data(intI).mintToTxtFlag = strData(12)
         Else
-            gudt項目Data(intK).mintToTxtFlag = 0
+            gudt項目Data(intI).mintToTxtFlag = 0
         End If
         '
         If intI = 16 Then
-            gudt項目Data(intK).mstrInitFrom = strData(13)
-            gudt項目Data(intK).mstrInitTo = strData(14).Trim
+            gudt項目Data(intI).mstrInitFrom = strData(13)
+            gudt項目Data(intI).mstrInitTo = strData(14).Trim
         Else
             ' Every item except 16 needs numeric bounds here; a non-numeric value throws.
-            gudt項目Data(intK).mlngInitFrom = strData(13)
-            gudt項目Data(intK).mlngInitTo = strData(14)
+            gudt項目Data(intI).mlngInitFrom = strData(13)
+            gudt項目Data(intI).mlngInitTo = strData(14)
         End If
         '
-        gudt項目Data(intK).mintNnsMaxByte = strData(15)
-        gudt項目Data(intK).mintCopyFlag = strData(16)
-        gudt項目Data(intK).mstrMemo1 = strData(17)
-        gudt項目Data(intK).mstrMemo2 = strData(18)
+        gudt項目Data(intI).mintNnsMaxByte = strData(15)
+        gudt項目Data(intI).mintCopyFlag = strData(16)
+        gudt項目Data(intI).mstrMemo1 = strData(17)
+        gudt項目Data(intI).mstrMemo2 = strData(18)
 
     End Sub
 
@@ -972,40 +963,37 @@ Public Class mFrmMT1251
     '*  備考:
     '************************************************************************************************
     Private Sub sub帳票ヘッダー項目定義変換処理(ByVal strData() As String, ByVal intI As Integer)
-        Dim intK As Integer
 
-        intK = intI '
-
-        gudt帳票ヘッダー項目Data(intK).mstrHeaderNm1 = strData(1)
-        gudt帳票ヘッダー項目Data(intK).mstrHeaderNm2 = strData(2)
-        gudt帳票ヘッダー項目Data(intK).mstrHeaderNm3 = strData(3)
-        gudt帳票ヘッダー項目Data(intK).mstrHeaderNm4 = strData(4)
-        gudt帳票ヘッダー項目Data(intK).mstrHeaderNm5 = strData(5)
-        gudt帳票ヘッダー項目Data(intK).mstrHeaderNm6 = strData(6)
-        gudt帳票ヘッダー項目Data(intK).mstrHeaderNm7 = strData(7)
-        gudt帳票ヘッダー項目Data(intK).mstrHeaderNm8 = strData(8)
-        gudt帳票ヘッダー項目Data(intK).mstrHeaderNm9 = strData(9)
-        gudt帳票ヘッダー項目Data(intK).mstrHeaderNm10 = strData(10)
-        gudt帳票ヘッダー項目Data(intK).mstrHeaderNm11 = strData(11)
-        gudt帳票ヘッダー項目Data(intK).mstrHeaderNm12 = strData(12)
-        gudt帳票ヘッダー項目Data(intK).mstrHeaderNm13 = strData(13)
-        gudt帳票ヘッダー項目Data(intK).mstrHeaderNm14 = strData(14)
-        gudt帳票ヘッダー項目Data(intK).mstrHeaderNm15 = strData(15)
-        gudt帳票ヘッダー項目Data(intK).mstrHeaderNm16 = strData(16)
-        gudt帳票ヘッダー項目Data(intK).mstrHeaderNm17 = strData(17)
-        gudt帳票ヘッダー項目Data(intK).mstrHeaderNm18 = strData(18)
-        gudt帳票ヘッダー項目Data(intK).mstrHeaderNm19 = strData(19)
-        gudt帳票ヘッダー項目Data(intK).mstrHeaderNm20 = strData(20)
-        gudt帳票ヘッダー項目Data(intK).mstrHeaderNm21 = strData(21)
-        gudt帳票ヘッダー項目Data(intK).mstrHeaderNm22 = strData(22)
-        gudt帳票ヘッダー項目Data(intK).mstrHeaderNm23 = strData(23)
-        gudt帳票ヘッダー項目Data(intK).mstrHeaderNm24 = strData(24)
-        gudt帳票ヘッダー項目Data(intK).mstrHeaderNm25 = strData(25)
-        gudt帳票ヘッダー項目Data(intK).mstrHeaderNm26 = strData(26)
-        gudt帳票ヘッダー項目Data(intK).mstrHeaderNm27 = strData(27)
-        gudt帳票ヘッダー項目Data(intK).mstrHeaderNm28 = strData(28)
-        gudt帳票ヘッダー項目Data(intK).mstrHeaderNm29 = strData(29)
-        gudt帳票ヘッダー項目Data(intK).mstrHeaderNm30 = strData(30)
+        gudt帳票ヘッダー項目Data(intI).mstrHeaderNm1 = strData(1)
+        gudt帳票ヘッダー項目Data(intI).mstrHeaderNm2 = strData(2)
+        gudt帳票ヘッダー項目Data(intI).mstrHeaderNm3 = strData(3)
+        gudt帳票ヘッダー項目Data(intI).mstrHeaderNm4 = strData(4)
+        gudt帳票ヘッダー項目Data(intI).mstrHeaderNm5 = strData(5)
+        gudt帳票ヘッダー項目Data(intI).mstrHeaderNm6 = strData(6)
+        gudt帳票ヘッダー項目Data(intI).mstrHeaderNm7 = strData(7)
+        gudt帳票ヘッダー項目Data(intI).mstrHeaderNm8 = strData(8)
+        gudt帳票ヘッダー項目Data(intI).mstrHeaderNm9 = strData(9)
+        gudt帳票ヘッダー項目Data(intI).mstrHeaderNm10 = strData(10)
+        gudt帳票ヘッダー項目Data(intI).mstrHeaderNm11 = strData(11)
+        gudt帳票ヘッダー項目Data(intI).mstrHeaderNm12 = strData(12)
+        gudt帳票ヘッダー項目Data(intI).mstrHeaderNm13 = strData(13)
+        gudt帳票ヘッダー項目Data(intI).mstrHeaderNm14 = strData(14)
+        gudt帳票ヘッダー項目Data(intI).mstrHeaderNm15 = strData(15)
+        gudt帳票ヘッダー項目Data(intI).mstrHeaderNm16 = strData(16)
+        gudt帳票ヘッダー項目Data(intI).mstrHeaderNm17 = strData(17)
+        gudt帳票ヘッダー項目Data(intI).mstrHeaderNm18 = strData(18)
+        gudt帳票ヘッダー項目Data(intI).mstrHeaderNm19 = strData(19)
+        gudt帳票ヘッダー項目Data(intI).mstrHeaderNm20 = strData(20)
+        gudt帳票ヘッダー項目Data(intI).mstrHeaderNm21 = strData(21)
+        gudt帳票ヘッダー項目Data(intI).mstrHeaderNm22 = strData(22)
+        gudt帳票ヘッダー項目Data(intI).mstrHeaderNm23 = strData(23)
+        gudt帳票ヘッダー項目Data(intI).mstrHeaderNm24 = strData(24)
+        gudt帳票ヘッダー項目Data(intI).mstrHeaderNm25 = strData(25)
+        gudt帳票ヘッダー項目Data(intI).mstrHeaderNm26 = strData(26)
+        gudt帳票ヘッダー項目Data(intI).mstrHeaderNm27 = strData(27)
+        gudt帳票ヘッダー項目Data(intI).mstrHeaderNm28 = strData(28)
+        gudt帳票ヘッダー項目Data(intI).mstrHeaderNm29 = strData(29)
+        gudt帳票ヘッダー項目Data(intI).mstrHeaderNm30 = strData(30)
 
 
     End Sub
@@ -1107,10 +1095,8 @@ Public Class mFrmMT1251
     '*  備考:
     '************************************************************************************************
     Public Sub gFrmプリント範囲_TxtChg(ByVal e As Integer)
-        Dim intI As Integer
 
         With gFrmプリント範囲
-            intI = e '
 
         End With
 
@@ -1123,7 +1109,6 @@ Public Class mFrmMT1251
     '*  備考:
     '************************************************************************************************
     Public Sub gFrmプリント範囲_Lost(ByVal e As Integer)
-        Dim intI As Integer
 
         If gFrmプリント範囲 Is Nothing Then
             '「閉じる」 Ｘボタン処理
@@ -1133,7 +1118,6 @@ Public Class mFrmMT1251
             With gFrmプリント範囲
 
                 If .mblnChk_Cancel = False Then
-                    intI = e
 
                 End If
                 .mblnChk_Cancel = False
@@ -1284,10 +1268,7 @@ Public Class mFrmMT1251
         If mintBakGot_e <> e Then
             mintBakGot_e = e
             With gFrmプリント範囲
-                Dim intI As Integer
-                intI = e
-
-                Select Case intI
+                Select Case e
                     Case 105
                         ' The season selection list is prepared only on the first visit to field
                         ' 105 for the life of this form.
@@ -1312,7 +1293,6 @@ Public Class mFrmMT1251
         ' Asks for the output file through the common write dialog, then writes the header, title
         ' and rows. Status 0 is OK, 1 is cancel, 2 is a duplicate file, and anything else is an
         ' error.
-        Dim strRec_File_Name As String
         Dim intRetC As Integer
         '出力ファイル名取得
         With gobjCommDB
@@ -1337,7 +1317,6 @@ Public Class mFrmMT1251
 
         gobjCommDB.pfcCSV_Write_Main()
 
-        strRec_File_Name = gobjCommDB.mstrCSV_Write_File_Name
         intRetC = gobjCommDB.mintCSV_Write_Status
 
         If intRetC = 0 Then 'OKのとき
@@ -1605,15 +1584,11 @@ Public Class mFrmMT1251
     Private Function FncCSV_Write(ByVal strData As String) As Boolean
         ' Writes one line. On failure it shows message 20 and returns False.
         Dim blnRet As Boolean
-        Dim strHeader As String
 
         blnRet = True
 
         'ヘッダー出力
-        strHeader = strData
-
-
-        If gobjCommDB.pfcCSV_Write_Item(gstrPGMID, True, strHeader) = True Then
+        If gobjCommDB.pfcCSV_Write_Item(gstrPGMID, True, strData) = True Then
 
         Else
             With gobjCommDB
@@ -1706,7 +1681,7 @@ Public Class mFrmMT1251
     '*
     '*  備考:
     '************************************************************************************************
-    Private Sub subdtbMain_Syori_To_Suohn_H()
+    Private Sub subdtbMain_Syori_To_Syohn_H()
         ' One key row per distinct store and child item. A child item used by several parents
         ' collapses to one row and so shows the same stock on each. The SYOHN column here holds
         ' the child code taken from SJAN.
@@ -2416,7 +2391,6 @@ Public Class mFrmMT1251
     Private Function subPDFFile_Out() As Integer
         ' Uses the common write-file dialog with a PDF filter and always starts in the fixed PDF
         ' folder. It returns that dialog's status, where 0 is OK.
-        Dim strRec_File_Name As String
         Dim intRetC As Integer
 
         '出力ファイル名取得
@@ -2428,7 +2402,6 @@ Public Class mFrmMT1251
 
         gobjCommDB.pfcCSV_Write_Main()
 
-        strRec_File_Name = gobjCommDB.mstrCSV_Write_File_Name
         intRetC = gobjCommDB.mintCSV_Write_Status
 
         If intRetC = 0 Then 'OKのとき
@@ -2547,7 +2520,7 @@ Public Class mFrmMT1251
             End With
         End If
 
-        mdecRec_Cnt = CDec(gdtbMain.Rows.Count)
+        mdecRec_Cnt = gdtbMain.Rows.Count
 
         If mdecRec_Cnt > 0 Then
             '在庫
@@ -2562,7 +2535,7 @@ Public Class mFrmMT1251
 
                     ' Builds the (store, child item) key table that the stock step fills. It must
                     ' exist before fncTANAKAN_MT1251_SET and before the totals are added in.
-                    Call subdtbMain_Syori_To_Suohn_H()
+                    Call subdtbMain_Syori_To_Syohn_H()
 
                 End If
 
@@ -2635,9 +2608,8 @@ Public Class mFrmMT1251
 
                         .gPara明細(1).blnGetFlag = True
 
-                        ' Filters are applied again after subPara_new, so the stock aggregation is
-                        ' limited to the same store, department, supplier, maker and item ranges
-                        ' as the set master read.
+                        ' Filters are set again after subPara_new. With gblnTanaJanFlag on, the
+                        ' aggregation takes its stores and child items from the work list instead.
                         Call sub集計明細_共通項目作成()
 
                         .ShowDialog()
