@@ -175,7 +175,9 @@ Public Class mFrmMT1251
         gobjSNAME = Nothing
         gFrmMs_Get = Nothing
 
+        gFrm集計明細.Dispose()
         gFrm集計明細 = Nothing
+        gFrmプリント範囲.Dispose()
         gFrmプリント範囲 = Nothing
 
 
